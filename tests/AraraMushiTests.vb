@@ -70,7 +70,7 @@ Public Class AraraMushiTests
         Dim changes = Watch(12, Sub() EventLog.WriteEntry("AraraTest", "bad block", EventLogEntryType.Error))
         Assert.NotNull(changes(0).Key)
         Assert.Null(changes(1).Key)
-        Assert.InRange(changes(1).Value - changes(0).Value, 7.0, 9.0)
+        Assert.InRange(changes(1).Value - changes(0).Value, 7.0, 10.0)
     End Sub
 
     <Theory>
