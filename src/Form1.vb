@@ -19,7 +19,12 @@ Public Class Form1
         Dim LastSource As String
 
         For Each EventNow In EventLog.GetEventLogs
-            EventCount = EventNow.Entries.Count
+            Try
+                EventCount = EventNow.Entries.Count
+            Catch ex As Exception When TypeOf ex Is InvalidOperationException Or TypeOf ex Is UnauthorizedAccessException
+                ' A log that this user may not read, such as Security, is skipped.
+                EventCount = 0
+            End Try
             If EventCount > 0 Then
                 LastEventType = EventNow.Entries(EventCount - 1).EntryType
                 LastTime = EventNow.Entries(EventCount - 1).TimeWritten
@@ -39,6 +44,7 @@ Public Class Form1
 
 
             End If
+            EventNow.Dispose()
         Next EventNow
 
     End Sub
@@ -49,7 +55,7 @@ Public Class Form1
         If Now.ToString.Substring(1, 15) = PastErrorDateTime Then Exit Sub
         PastErrorDateTime = Now.ToString.Substring(1, 15)
         Me.BackgroundImage = My.Resources.araramushipic
-        My.Computer.Audio.Play("arara3.wav")
+        My.Computer.Audio.Play(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Form1).Assembly.Location), "arara3.wav"))
         ' 750 × 10 ms ≈ 7.5 s with the picture shown; DoEvents keeps the form painting.
         For tens As Integer = 1 To 750
             System.Windows.Forms.Application.DoEvents()

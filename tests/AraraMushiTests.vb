@@ -1,11 +1,11 @@
 ' One test a job of shared/JOBS.md, then the rules that the watch rests on.
 Public Class AraraMushiTests
 
-    ' The built program's folder: AraraMushi.exe and the arara3.wav that it plays from the working folder.
+    ' The built program's folder: AraraMushi.exe and the arara3.wav that it plays.
     Shared ReadOnly ProgramFolder As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
 
-    Shared Function Run(file As String, arguments As String) As Process
-        Return Process.Start(New ProcessStartInfo(file, arguments) With {.WorkingDirectory = ProgramFolder, .UseShellExecute = False})
+    Shared Function Run(file As String, arguments As String, Optional workingFolder As String = Nothing) As Process
+        Return Process.Start(New ProcessStartInfo(file, arguments) With {.WorkingDirectory = If(workingFolder, ProgramFolder), .UseShellExecute = False})
     End Function
 
     ' Shows a Form1 for the given work, then disposes it with its tray icon: Mono's NotifyIcon does not join the
@@ -24,7 +24,6 @@ Public Class AraraMushiTests
     ' Writes entries into a fresh event-log folder early in a minute, shows a Form1 and keeps it running
     ' for the given seconds; returns each picture that its timer sets, with the seconds since it was shown.
     Shared Function Watch(seconds As Integer, write As Action) As List(Of KeyValuePair(Of Image, Double))
-        Environment.CurrentDirectory = ProgramFolder
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & folder)
         ' The code matches an entry to the minute: start early enough that a second shock would still match.
@@ -95,6 +94,28 @@ Public Class AraraMushiTests
                                     EventLog.WriteEntry("AraraTest", "bad block", EventLogEntryType.Error)
                                 End Sub)
         Assert.Equal(1, changes.Where(Function(change) change.Key IsNot Nothing).Count())
+    End Sub
+
+    ' Root without the rights to pass file modes stands for a user who may not read the Security log.
+    <Fact>
+    Sub TheWatchSkipsAnUnreadableLogAndTheShockFindsItsSoundFromAnotherWorkingFolder()
+        Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & folder)
+        EventLog.CreateEventSource("Audit", "Security")
+        EventLog.WriteEntry("Audit", "logon", EventLogEntryType.Information)
+        Run("chmod", "000 " & Path.Combine(folder, "Security")).WaitForExit()
+        While Now.Second >= 40
+            Threading.Thread.Sleep(200)
+        End While
+        EventLog.WriteEntry("AraraTest", "bad block", EventLogEntryType.Error)
+        Using program = Run("setpriv", "--bounding-set -dac_override,-dac_read_search mono " & Path.Combine(ProgramFolder, "AraraMushi.exe"), Path.GetTempPath())
+            Try
+                Assert.False(program.WaitForExit(8000))
+            Finally
+                If Not program.HasExited Then program.Kill()
+            End Try
+        End Using
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
