@@ -33,8 +33,7 @@ Public Class Form1
                 ' Compares characters 2–16 of culture-formatted date strings, so a fresh event
                 ' depends on the current date format.
                 If LastTime.ToString.Substring(1, 15) = Now.ToString.Substring(1, 15) Then
-                    ' EntryType 1 is EventLogEntryType.Error.
-                    If LastEventType = 1 Then
+                    If LastEventType = EventLogEntryType.Error Then
                         AraraShock()
                     End If
                     If LastSource.ToLower = "application popup" Or LastSource.ToLower = "disk" Or LastSource.ToLower = "cdrom" Then
